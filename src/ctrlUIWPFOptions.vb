@@ -129,6 +129,10 @@ Class clsVMUserRole
         ' A password is stored only when the dialog is confirmed.
         If wndUserChangePassword.FactoryShowDialog(clsFormsParentWrapper.GetParentWindow(m_Ui), m_UserRoleName, password, isadministratorinitialpassword) Then
             clsHash.SavePassword(m_UserRoleId, password)
+            ' The role is active from now on, whichever caller stored the password.
+            m_IsActive = True
+            OnPropertyChanged("IsActive")
+            OnPropertyChanged("IsActiveImage")
             noactivation = True
         End If
         Return noactivation
@@ -260,7 +264,7 @@ Public Class ctrlUIWPFOptions
         ' be set before the panel can be used. Otherwise the existing one is asked for. Cancelling
         ' either dialog closes the panel.
         If clsHash.ValidatePassword(4, "") Then
-            Dim useradmin As New clsVMUserRole(PACTwareEnumUserRole.Administrator, Me)
+            Dim useradmin As clsVMUserRole = m_Viewmodel.UserRoles(PACTwareEnumUserRole.Administrator - 1)
             exit_ = Not useradmin.ChangePassword(True)
         Else
             exit_ = Not wndUserAdminPassword.FactoryShowDialog(clsFormsParentWrapper.GetParentWindow(Me))
