@@ -98,12 +98,12 @@ Class clsVMUserRole
 
     Public ReadOnly Property IsActiveImage As Viewbox
         Get
-            Dim imagesource As Viewbox = Nothing
+            Dim activeimage As Viewbox = Nothing
             ' An inactive role returns Nothing, so no image is shown.
             If m_IsActive Then
-                imagesource = clsWpfHelper.GetImage("ImageActive")
+                activeimage = clsWpfHelper.GetImage("ImageActive")
             End If
-            Return imagesource
+            Return activeimage
         End Get
     End Property
 
@@ -124,7 +124,7 @@ Class clsVMUserRole
 #Region "Public function"
 
     Public Function ChangePassword(Optional ByVal isadministratorinitialpassword As Boolean = False) As Boolean
-        Dim noactivation As Boolean = False
+        Dim passwordsaved As Boolean = False
         Dim password As String = ""
         ' A password is stored only when the dialog is confirmed.
         If wndUserChangePassword.FactoryShowDialog(clsFormsParentWrapper.GetParentWindow(m_Ui), m_UserRoleName, password, isadministratorinitialpassword) Then
@@ -133,9 +133,9 @@ Class clsVMUserRole
             m_IsActive = True
             OnPropertyChanged("IsActive")
             OnPropertyChanged("IsActiveImage")
-            noactivation = True
+            passwordsaved = True
         End If
-        Return noactivation
+        Return passwordsaved
     End Function
 
 #End Region
@@ -259,17 +259,17 @@ Public Class ctrlUIWPFOptions
     Private Sub Timer_Tick(sender As Object, e As EventArgs)
         ' Stopping the timer first makes the prompt run only once.
         m_Timer.Stop()
-        Dim exit_ As Boolean = False
+        Dim cancelled As Boolean = False
         ' If slot 4 still validates against an empty password, a new administrator password must
         ' be set before the panel can be used. Otherwise the existing one is asked for. Cancelling
         ' either dialog closes the panel.
         If clsHash.ValidatePassword(4, "") Then
             Dim useradmin As clsVMUserRole = m_Viewmodel.UserRoles(PACTwareEnumUserRole.Administrator - 1)
-            exit_ = Not useradmin.ChangePassword(True)
+            cancelled = Not useradmin.ChangePassword(True)
         Else
-            exit_ = Not wndUserAdminPassword.FactoryShowDialog(clsFormsParentWrapper.GetParentWindow(Me))
+            cancelled = Not wndUserAdminPassword.FactoryShowDialog(clsFormsParentWrapper.GetParentWindow(Me))
         End If
-        If exit_ Then
+        If cancelled Then
             CloseUi()
             Exit Sub
         End If
